@@ -598,7 +598,7 @@ L0:
 
             End If
 
-            MailGet2(False)
+            MailGet(False)
 
         End If
 

@@ -1,7 +1,6 @@
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private Declare Ansi Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
 
 #Region "CAM操作"
 
@@ -563,6 +562,10 @@ Partial Public Class frmMain
         JpgDispose = rdDispose.Checked
     End Sub
 
+    Private Sub rdRes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdRes.Click, rdNonRes.Click
+        ReqRes = rdRes.Checked
+    End Sub
+
     Private Sub ヘルプHToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ヘルプHToolStripMenuItem1.Click
 
         Dim wExe As String = My.Application.Info.DirectoryPath
@@ -605,7 +608,7 @@ Partial Public Class frmMain
         ReceiveContents = txtContents.Text
     End Sub
 
-    Private Sub cmbTimer_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbTimer.TextChanged
+    Private Sub cmbTimer_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbTimer.TextChanged, cmbTimer.SelectedIndexChanged
 
         Dim ret As Boolean
         With cmbTimer

@@ -346,6 +346,47 @@ Partial Public Class frmMain
         Catch ex As Exception
         End Try
     End Sub
+    Private Sub tmReceive_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmReceive.Tick
+        'リクエストメールの受信と応答
+        If TimerEnable Then
+            MailGet(True)
+        End If
+    End Sub
+    Private Sub MailSending4()
+        'リクエストメールへの応答
+        If MailAddr <> "" And SMTP <> "" And SenderAddr <> "" Then
+            Dim msgSend As New MailMessage
+            Try
+                msgSend.From = New MailAddress(SenderAddr, "My Sweet Baby")
+                msgSend.To.Add(New MailAddress(MailAddr))
+                msgSend.Body = Nen & "年" & Tsuki & "月" & Nichi & "日 " & _
+                               Ji & "時" & Hun & "分" & Byo & "秒" & vbCrLf
+                If Not OverDue Then
+                    msgSend.Subject = "ママ(^0^)（リクエスト応答）"
+                    msgSend.Body = msgSend.Body & "リクエストにお応えします。" & vbCrLf & _
+                                                  "今の赤ちゃんの様子です。"
+                    msgSend.Attachments.Add(New Attachment(ReqJpgName))
+                Else
+                    msgSend.Subject = "MySweetBabyからのお知らせ"
+                    msgSend.Body = "試用期間を超えているか、登録情報が壊れていますので画像添付は行いません。" & vbCrLf & _
+                                   "続けてご使用の場合は登録をお願いします。"
+                End If
+                Dim smpSend As New SmtpClient
+                smpSend.Host = SMTP
+                smpSend.Send(msgSend)
+                msgSend.Dispose()
+
+                ErrLog(MailAddr & "へリクエスト応答しました。")
+            Catch ex As Exception
+                ErrLog("メールリクエスト応答エラーです。")
+            End Try
+        End If
+        'リクエスト応答データのファイルクリア
+        Try
+            Kill(ReqJpgName)
+        Catch ex As Exception
+        End Try
+    End Sub
 #End Region
 #Region "メールの取得"
     Private Sub MailGet(ByVal Mode As Boolean)
@@ -389,9 +430,9 @@ Partial Public Class frmMain
                         If ReceiveContents = "" Then
                             ix = ix + 1
                         Else
-                            ' The body text only counts when its match starts after the first
-                            ' character; a match at position 1 returns 1 and is not counted.
-                            If InStr(objTmpMail(4), ReceiveContents, CompareMethod.Binary) > 1 Then ix = ix + 1
+                            ' The body counts when it holds the configured text anywhere, from
+                            ' its first character on, as Subject and From do.
+                            If InStr(objTmpMail(4), ReceiveContents, CompareMethod.Binary) > 0 Then ix = ix + 1
                         End If
                         '３点セットで来た場合で
                         If ix = 3 Then
