@@ -291,7 +291,7 @@ Partial Public Class frmMain
         Kekka = GetReg(SubKey, KeyName)
         ' Only these minute values are accepted. Anything else, including an earlier stored
         ' "送信しない", is stored as "送信しない" and sets TimeValue to 0.
-        If (Kekka <> "1") And (Kekka <> "3") And (Kekka <> "5") And (Kekka <> "10") And (Kekka <> "15") And (Kekka <> "20") And (Kekka <> "30") And (Kekka <> "60") And (Kekka <> "90") And (Kekka <> "120") Then
+        If (Kekka <> "1") And (Kekka <> "2") And (Kekka <> "5") And (Kekka <> "10") And (Kekka <> "15") And (Kekka <> "20") And (Kekka <> "30") And (Kekka <> "60") And (Kekka <> "90") And (Kekka <> "120") Then
             Kekka = "送信しない"
             SubKey = "Software\MySweetBaby"
             KeyName = "Timer"
@@ -302,6 +302,27 @@ Partial Public Class frmMain
             TimeValue = CInt(Val(Kekka) * 60 * 1000)
         End If
         cmbTimer.Text = Kekka
+    End Sub
+    ''' <summary>
+    ''' Writes back what the user changed, in the keys and forms that InitialProcess reads.
+    ''' </summary>
+    Private Sub frmMain_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        Dim SubKey As String = "Software\MySweetBaby"
+        SetReg(SubKey, "MailAddr", MailAddr)
+        SetReg(SubKey, "SMTP", SMTP)
+        SetReg(SubKey, "POP3", POP3)
+        SetReg(SubKey, "Acct", Acct)
+        SetReg(SubKey, "PWD", PWD)
+        SetReg(SubKey, "ReceiveSubject", ReceiveSubject)
+        SetReg(SubKey, "ReceiveContents", ReceiveContents)
+        SetReg(SubKey, "SenderAddr", SenderAddr)
+        SetReg(SubKey, "ReqRes", If(ReqRes, "Y", "N"))
+        SetReg(SubKey, "JpgDispose", If(JpgDispose, "Y", "N"))
+        SetRate(Rate)
+        For i As Integer = 1 To 4
+            SetReg(SubKey, "X" & i, Format(XY(1, i), ""))
+            SetReg(SubKey, "Y" & i, Format(XY(2, i), ""))
+        Next
     End Sub
     ''' <summary>
     ''' Draws the area as four separate controls: left edge from point 1 to 2, bottom edge from 2 to

@@ -441,6 +441,10 @@ Partial Public Class frmMain
 
     End Sub
 
+    Private Sub tmSOff_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmSOff.Tick
+        tmSOff.Enabled = False
+    End Sub
+
     Private Sub AlarmProcess()
 
 
