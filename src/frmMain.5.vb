@@ -24,7 +24,10 @@ Partial Public Class frmMain
             '印刷する
             Try
                 PrintPreviewDialog1.Document = PrintDocument1
+                Dim Controller As System.Drawing.Printing.PrintController = PrintDocument1.PrintController
                 PrintPreviewDialog1.ShowDialog()
+                ' Mono's preview leaves its own controller on the document: give the printer's back.
+                PrintDocument1.PrintController = Controller
             Catch mex As Exception
                 MsgBox("(M050) プレビュー画面を表示しようとしたときにエラーが発生しました。 " & vbCrLf & _
                        "プリンタが接続されているか確認してください。", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, Me.Text)

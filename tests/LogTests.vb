@@ -40,7 +40,7 @@ Public Class LogTests
     End Function
 
     <Fact>
-    Public Sub PreviewLaysTheLogOutAndWithNoLogSaysM051()
+    Public Sub PreviewLaysTheLogOutLeavesPrintingToThePrinterAndWithNoLogSaysM051()
         Dim f = OpenMain(Color.White)
         f.ログプレビューVToolStripMenuItem.PerformClick()
         Assert.True(Dialogs.Said("M051"))
@@ -59,6 +59,7 @@ Public Class LogTests
         Assert.Contains("first line""" & vbCrLf, PrintData)
         Dim inked = Enumerable.Range(0, page.Height).Count(Function(y) Enumerable.Range(0, page.Width \ 4).Any(Function(x) page.GetPixel(x * 4, y).GetBrightness() < 0.5))
         Assert.InRange(inked, 10, page.Height \ 4)
+        Assert.Contains("second line", PagesOf(PrintLog(f))(0))
     End Sub
 
     <Fact>
