@@ -75,6 +75,7 @@ Public MustInherit Class FormTest
             f.Close()
         Next
         Dialogs.Dispose()
+        Directory.Delete(Work, True)
     End Sub
 
 End Class
