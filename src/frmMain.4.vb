@@ -1,7 +1,6 @@
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-
 #Region "CAM操作"
 
     ''' <summary>
