@@ -43,11 +43,18 @@ start_hosts() {
   cp hosts/users "$RUN/users"
   dovecot -c "$RUN/dovecot.conf"
   # a PDF printer as the default printer
-  pgrep -x cupsd >/dev/null || { detach cupsd /usr/sbin/cupsd -f; sleep 2; }
+  pgrep -x cupsd >/dev/null || detach cupsd /usr/sbin/cupsd -f
+  ready "lpstat -r | grep -qx 'scheduler is running'"
   lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
   lpoptions -d PDF >/dev/null
   export MAILDIR="$RUN/Maildir" PDF_DIR="$(getent passwd "$(id -un)" | cut -d: -f6)/PDF"
-  sleep 1
+  ready "exec 3<>/dev/tcp/127.0.0.1/25"
+  ready "exec 3<>/dev/tcp/127.0.0.1/110"
+}
+
+ready() {  # ready CHECK: waits up to 30 s for CHECK to succeed
+  for _ in $(seq 30); do (eval "$1") >/dev/null 2>&1 && return; sleep 1; done
+  echo "not ready: $1" >&2; return 1
 }
 
 case "${1:-}" in
