@@ -54,6 +54,7 @@ Partial Public Class frmMain
             End If
             FileClose(1)
         Catch ex As Exception
+            FileClose(1)
             MsgBox("(M052) ログデータはありません。", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, Me.Text)
         End Try
     End Sub

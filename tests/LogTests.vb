@@ -83,6 +83,22 @@ Public Class LogTests
         Dim again = PagesOf(PrintLog(f)).Where(Function(p) p.Contains("log line")).ToArray()
         Assert.Equal(pages.Length, again.Length)
         Assert.Contains("log line 001", again(0))
+
+        ' Printing to a file whose name is then cancelled fails with M052 and leaves the log usable.
+        Dialogs.Seen.Clear()
+        Dialogs.Handle = Sub(d)
+                             Dim toFile = Find(Of CheckBox)(d, "Print to fil&e")
+                             If toFile Is Nothing Then
+                                 d.DialogResult = DialogResult.Cancel
+                             Else
+                                 toFile.Checked = True
+                                 Find(Of Button)(d, "OK").PerformClick()
+                             End If
+                         End Sub
+        f.ログ印刷PToolStripMenuItem.PerformClick()
+        Assert.True(Dialogs.Said("M052"))
+        f.ErrLog("after the failed print")
+        Assert.Contains("after the failed print", Log())
     End Sub
 
     <Fact>
