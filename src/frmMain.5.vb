@@ -440,12 +440,10 @@ Partial Public Class frmMain
                         End If
                         '３点セットで来た場合で
                         If ix = 3 Then
-                            ' The first six characters are dropped before parsing. If the rest
-                            ' does not parse, the whole pass ends in the catch and the work folder
-                            ' is not cleared.
-                            CurrentDateTime = DateTime.Parse(Mid(objTmpMail(2), 7))
+                            ' The first six characters are dropped before parsing. A mail whose
+                            ' date does not parse is passed over.
                             'ファイル書込み時間が前回書込み時間を超えているかチェック
-                            If CurrentDateTime > LastDateTime Then
+                            If DateTime.TryParse(Mid(objTmpMail(2), 7), CurrentDateTime) AndAlso CurrentDateTime > LastDateTime Then
                                 '起動時刻を超えている場合のみ取り込む('２．起動時刻を超えているかどうかをチェック
                                 If CurrentDateTime > srctime Then
                                     srctime = CurrentDateTime

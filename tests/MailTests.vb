@@ -91,6 +91,11 @@ Public Class MailTests
         f.tmReceive.Interval = 300
         f.cmdWatch.PerformClick()
         Threading.Thread.Sleep(1100)
+        ' A request whose date does not parse is passed over, and the ones after it are answered.
+        Dim odd = MimeKit.MimeMessage.CreateFromMailMessage(New System.Net.Mail.MailMessage("mama@localhost", "baby@localhost", "Hello baby", Body))
+        odd.Headers("Date") = "Wed, 16 Dec 2026 11:00:00 +0900 (JST)"
+        odd.WriteTo(Path.Combine(Environment.GetEnvironmentVariable("MAILDIR"), "new", "odd"))
+        WaitFor(Function() False, 1)
         SendRequest("other@localhost", "Hello baby")
         SendRequest("mama@localhost", "Hi")
         SendRequest("mama@localhost", "Hello baby")
