@@ -577,6 +577,7 @@ Partial Public Class frmMain
             ' 6 = 70. Higher values move the line up.
             X = CDbl(picAdjust.Top) + (CDbl(picAdjust.Height) / CDbl(trSense.Maximum)) * (CDbl(trSense.Maximum) - CDbl((trSense.Value)))
             lnBorder.Top = X
+            G.Dispose() : P.Dispose()
             Windows.Forms.Application.DoEvents()
         End If
         Call CamStart(TargetCam, picCam)

@@ -193,6 +193,7 @@ Partial Public Class frmMain
         '最初の5回はスキップ
         If TestCounter <= 5 Then
             ' The first five ticks take no frame and draw nothing.
+            gr.Dispose() : pn.Dispose() : pn2.Dispose()
             Exit Sub
         End If
 
@@ -237,6 +238,7 @@ Partial Public Class frmMain
         End If
 
         NewGuideLine = TestScore
+        gr.Dispose() : pn.Dispose() : pn2.Dispose()
 
     End Sub
 
@@ -287,6 +289,7 @@ Partial Public Class frmMain
             Next
 
         Next
+        bitSource.Dispose()
 
         ' The first frame after ScoreTable is reset has no earlier frame to compare with, so it
         ' scores 0 and only serves as the baseline.

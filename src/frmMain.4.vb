@@ -391,7 +391,10 @@ Partial Public Class frmMain
         ' The first 20 ticks are skipped. Tick 21 only seeds the graph start if AlarmStartStatus
         ' is still True; plotting begins after that.
         AlarmCounter += 1
-        If AlarmCounter <= 20 Then Exit Sub
+        If AlarmCounter <= 20 Then
+            wG.Dispose() : p1.Dispose() : p2.Dispose()
+            Exit Sub
+        End If
 
         ' AlarmScore is filled here before both the graph and the alarm test below. That test
         ' fires when the score exceeds Rate × 5, e.g. above 50 for Rate 10.
@@ -424,6 +427,7 @@ Partial Public Class frmMain
         'ガイドラインより1cm以上上にグラフが来たらAlarm処理
         If AlarmScore > Rate * 5 Then Call AlarmProcess()
         NewGuideLine = AlarmScore
+        wG.Dispose() : p1.Dispose() : p2.Dispose()
     End Sub
 
     Private Sub tmIntvl_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmIntvl.Tick

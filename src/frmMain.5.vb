@@ -287,6 +287,7 @@ Partial Public Class frmMain
         picImg.Image.Save(TimeJpgName, ImageFormat.Jpeg)
 
         MailSending3()
+        TimeBitMap.Dispose()
 
     End Sub
     Private Sub MailSending3()
@@ -469,6 +470,7 @@ Partial Public Class frmMain
                                     picImg.Image.Save(ReqJpgName, ImageFormat.Jpeg)
 
                                     MailSending4()
+                                    TmpBitMap.Dispose()
                                 End If
                                 ' The time is written to the registry after each accepted mail, so
                                 ' a restart skips requests already handled.
