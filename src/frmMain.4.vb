@@ -521,6 +521,7 @@ Partial Public Class frmMain
             Catch ex As Exception
                 ' Any failure, from a malformed address to a refused connection, is logged with
                 ' this one message; the exception detail is not kept.
+                msg.Dispose()
                 Call ErrLog("メール送信エラー")
             End Try
 

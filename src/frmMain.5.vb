@@ -341,6 +341,7 @@ Partial Public Class frmMain
 
                 ErrLog(MailAddr & "へタイマ送信しました。")
             Catch ex As Exception
+                msgSend.Dispose()
                 ErrLog("メールタイマ送信エラーです。")
             End Try
         End If
@@ -383,6 +384,7 @@ Partial Public Class frmMain
 
                 ErrLog(MailAddr & "へリクエスト応答しました。")
             Catch ex As Exception
+                msgSend.Dispose()
                 ErrLog("メールリクエスト応答エラーです。")
             End Try
         End If
