@@ -460,8 +460,7 @@ Partial Public Class frmMain
         tmIntvl.Enabled = True
 
         ' The time fields are set first because ErrLog and the mail body read them. They are not
-        ' zero-padded, so different times can give the same file name, e.g. month 1 day 12 and
-        ' month 11 day 2.
+        ' zero-padded, so the file name pads them: month 1 day 12 and month 11 day 2 differ there.
         Nen = Format(Year(Now), "")
         Tsuki = Format(Month(Now), "")
         Nichi = Format(Day(Now), "")
@@ -476,10 +475,12 @@ Partial Public Class frmMain
 
         Call GetBitMap()
         Dim imgBmp As New System.Drawing.Bitmap(picImg.Image)
-        JpgName = MyPath & "\jpg\" & Nen & Tsuki & Nichi & Ji & Hun & Byo & ".jpg"
+        JpgName = MyPath & "\jpg\" & Nen & Tsuki.PadLeft(2, "0"c) & Nichi.PadLeft(2, "0"c) & _
+            Ji.PadLeft(2, "0"c) & Hun.PadLeft(2, "0"c) & Byo.PadLeft(2, "0"c) & ".jpg"
         ' The jpg folder under MyPath must already exist; nothing here creates it.
         picImg.Image.Save(JpgName, System.Drawing.Imaging.ImageFormat.Jpeg)
         Call MailSending2()
+        imgBmp.Dispose()
 
     End Sub
 
