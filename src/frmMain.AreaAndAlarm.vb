@@ -479,12 +479,12 @@ Partial Public Class frmMain
             Ji.PadLeft(2, "0"c) & Hun.PadLeft(2, "0"c) & Byo.PadLeft(2, "0"c) & ".jpg"
         ' The jpg folder under MyPath must already exist; nothing here creates it.
         picImg.Image.Save(JpgName, System.Drawing.Imaging.ImageFormat.Jpeg)
-        Call MailSending2()
+        Call MailSendingAlarm()
         imgBmp.Dispose()
 
     End Sub
 
-    Private Sub MailSending2()
+    Private Sub MailSendingAlarm()
 
         ' Mail goes out only when recipient, SMTP host and sender are all non-empty. Otherwise
         ' this falls straight through to DeleteJpg.

@@ -60,7 +60,7 @@ Partial Public Class frmMain
     End Sub
     '印刷時に発生するイベント
     Dim a As Integer
-    Private Sub pdoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
+    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         'フォントを決める
         Dim Font As New Font("MS明朝", 10.5)
         '印刷対象幅と高さに基づいて１ページあたりの行数を計算する
@@ -165,7 +165,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        MailGet3(DetDtl)
+        MailGetTest(DetDtl)
 
         If Not DetDtl Then
             MsgBox("(M053)サーバエラーです。", MsgBoxStyle.OkOnly, "Oh, My Dog!!")
@@ -225,7 +225,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub MailGet3(ByRef Rslt As Boolean)
+    Private Sub MailGetTest(ByRef Rslt As Boolean)
         Dim pop3server As String = POP3
         Dim username As String = Acct
         Dim password As String = PWD
@@ -286,11 +286,11 @@ Partial Public Class frmMain
         TimeJpgName = MyPath & "\time" & Nen & Tsuki & Nichi & Ji & Hun & Byo & ".jpg"
         picImg.Image.Save(TimeJpgName, ImageFormat.Jpeg)
 
-        MailSending3()
+        MailSendingTimer()
         TimeBitMap.Dispose()
 
     End Sub
-    Private Sub MailSending3()
+    Private Sub MailSendingTimer()
         ' Without all three settings nothing is sent or logged, but the jpg is still deleted
         ' below.
         If MailAddr <> "" And SMTP <> "" And SenderAddr <> "" Then
@@ -358,7 +358,7 @@ Partial Public Class frmMain
             MailGet(True)
         End If
     End Sub
-    Private Sub MailSending4()
+    Private Sub MailSendingRequest()
         'リクエストメールへの応答
         If MailAddr <> "" And SMTP <> "" And SenderAddr <> "" Then
             Dim msgSend As New MailMessage
@@ -471,7 +471,7 @@ Partial Public Class frmMain
                                     ReqJpgName = MyPath & "\Req" & Nen & Tsuki & Nichi & Ji & Hun & Byo & ".jpg"
                                     picImg.Image.Save(ReqJpgName, ImageFormat.Jpeg)
 
-                                    MailSending4()
+                                    MailSendingRequest()
                                     TmpBitMap.Dispose()
                                 End If
                                 ' The time is written to the registry after each accepted mail, so

@@ -230,15 +230,15 @@ Partial Public Class frmMain
         ' Checks that the stored corners keep their order: point 1 top-left, 2 bottom-left, 3
         ' bottom-right, 4 top-right. X1 must be left of X4, Y2 below Y1, X3 right of X2, and so
         ' on.
-        GetArea2(1, 1, "X1", Flg)
-        GetArea2(2, 1, "Y1", Flg)
-        GetArea2(1, 2, "X2", Flg)
-        GetArea2(2, 2, "Y2", Flg)
-        GetArea2(1, 3, "X3", Flg)
-        GetArea2(2, 3, "Y3", Flg)
-        GetArea2(1, 4, "X4", Flg)
-        GetArea2(2, 4, "Y4", Flg)
-        ' Flg is only ever set to 2 in GetArea2 and never cleared, so a failure from the GetArea
+        CheckArea(1, 1, "X1", Flg)
+        CheckArea(2, 1, "Y1", Flg)
+        CheckArea(1, 2, "X2", Flg)
+        CheckArea(2, 2, "Y2", Flg)
+        CheckArea(1, 3, "X3", Flg)
+        CheckArea(2, 3, "Y3", Flg)
+        CheckArea(1, 4, "X4", Flg)
+        CheckArea(2, 4, "Y4", Flg)
+        ' Flg is only ever set to 2 in CheckArea and never cleared, so a failure from the GetArea
         ' chain or any ordering check below leads to the whole default area being written back.
         If Flg <> 0 Then
             ' Default area corners give a rectangle from X 78 to 270 and Y 198 to 341. ReLine then
@@ -447,7 +447,7 @@ Partial Public Class frmMain
         End Select
         XY(PntXY, PntIdx) = f
     End Sub
-    Private Sub GetArea2(ByVal PntXY As Integer, ByVal PntIdx As Integer, ByVal RK As String, ByRef Flg As Integer)
+    Private Sub CheckArea(ByVal PntXY As Integer, ByVal PntIdx As Integer, ByVal RK As String, ByRef Flg As Integer)
         Dim f As Integer
         f = XY(PntXY, PntIdx)
         Select Case PntIdx

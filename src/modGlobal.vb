@@ -9,7 +9,7 @@ Module modGlobal
 
     Public ReqRes, JpgDispose, CamMode, TestStatus, TestStartStatus, AlarmStatus, AlarmStartStatus As Boolean
     Public AlarmSignal, ScoreInit, TimerEnable As Boolean
-    ' The trial check that AlarmProcess and MailSending3 obey.
+    ' The trial check that AlarmProcess, MailSendingTimer and MailSendingRequest obey.
     Public OverDue As Boolean
 
     Public Rate, TimeValue, CamCount, TargetCam, MouseMode, TestCounter, TestScore As Integer
