@@ -246,17 +246,17 @@ Partial Public Class frmMain
 
         ' Any error here, including a failed capture, stops all four timers, appends a line to
         ' MySweetBaby.log and closes the form.
-        On Error GoTo L0
+        On Error GoTo CaptureError
 
         Dim bitSource As Bitmap
         Dim pixColor As Color
-        Dim Black As Integer
+        Dim Sampled As Integer
 
         '画像を取り込む
         GetBitMap()
         bitSource = New Bitmap(picImg.Image)
 
-        Black = 0
+        Sampled = 0
 
         For i = 1 To 32
 
@@ -276,11 +276,11 @@ Partial Public Class frmMain
                 If ((xPos >= XY(1, 1) And xPos <= XY(1, 4)) And
                     (yPos >= XY(2, 1) And yPos <= XY(2, 2))) Then
                     ' Logo points are stored as black in both the current and the previous table,
-                    ' so they add nothing to Diff, and they are not counted in Black.
+                    ' so they add nothing to Diff, and they are not counted in Sampled.
                     pixColor = Color.FromArgb(0, 0, 0)
                 Else
                     pixColor = bitSource.GetPixel((i * 10) - 1, (j * 10) - 1)
-                    Black = Black + 1
+                    Sampled = Sampled + 1
                 End If
 
                 'スコアテーブルをセット
@@ -351,10 +351,10 @@ Partial Public Class frmMain
 
             ' Score is the average per-channel change of the sample points outside the logo,
             ' scaled so that an average change of 25.5 (a tenth of 255) gives 100. For example,
-            ' Black = 700 and Diff = 26775 give 26775 / 3 * 1000 / 255 / 700 = 50. Larger values
-            ' are capped at 100 below. Black is the divisor, so at least one point must lie
+            ' Sampled = 700 and Diff = 26775 give 26775 / 3 * 1000 / 255 / 700 = 50. Larger values
+            ' are capped at 100 below. Sampled is the divisor, so at least one point must lie
             ' outside the logo.
-            Score = CInt((Diff / 3 * 1000) / 255 / Black)
+            Score = CInt((Diff / 3 * 1000) / 255 / Sampled)
             If Score > 100 Then
                 Score = 100
             End If
@@ -374,7 +374,7 @@ Partial Public Class frmMain
 
         Exit Sub
 
-L0:
+CaptureError:
 
         tmTest.Enabled = False
         tmWatch.Enabled = False

@@ -59,7 +59,7 @@ Partial Public Class frmMain
         End Try
     End Sub
     '印刷時に発生するイベント
-    Dim a As Integer
+    Dim PrintPos As Integer
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         'フォントを決める
         Dim Font As New Font("MS明朝", 10.5)
@@ -93,22 +93,22 @@ Partial Public Class frmMain
         '印刷フォーマットを決定
         Dim sf As New StringFormat(StringFormatFlags.LineLimit)
 
-        ' 文字列の印刷バッファからA項目より後の文字列を印刷する
+        ' 文字列の印刷バッファからPrintPosより後の文字列を印刷する
         Dim CharNum, LineNumSub As Integer
 
-        ' Mid is 1-based, so a + 1 resumes right after the last printed character. With LineLimit,
+        ' Mid is 1-based, so PrintPos + 1 resumes right after the last printed character. With LineLimit,
         ' CharNum counts only characters on lines that fit whole. For example, if 1800 of 5000
         ' characters fit, page two starts at Mid(PrintData, 1801).
-        e.Graphics.MeasureString(Mid(PrintData, a + 1), Font, New SizeF(printWidth, printHeight), sf, CharNum, LineNumSub)
-        e.Graphics.DrawString(Mid(PrintData, a + 1), Font, System.Drawing.Brushes.Black, PrintArea, sf)
+        e.Graphics.MeasureString(Mid(PrintData, PrintPos + 1), Font, New SizeF(printWidth, printHeight), sf, CharNum, LineNumSub)
+        e.Graphics.DrawString(Mid(PrintData, PrintPos + 1), Font, System.Drawing.Brushes.Black, PrintArea, sf)
 
-        ' a keeps its value between PrintPage calls, so each page continues where the last one
+        ' PrintPos keeps its value between PrintPage calls, so each page continues where the last one
         ' stopped.
-        a = a + CharNum
+        PrintPos = PrintPos + CharNum
 
-        ' a goes back to 0 only after the last page, so the next preview or print starts from the
+        ' PrintPos goes back to 0 only after the last page, so the next preview or print starts from the
         ' top again.
-        If a < PrintData.Length Then
+        If PrintPos < PrintData.Length Then
             ' まだ印刷する文字が残っているとき
             '   1ページ分の印刷データを準備できたことを報告する
             e.HasMorePages = True
@@ -117,7 +117,7 @@ Partial Public Class frmMain
             '   1ページ分の印刷データを準備できなかったことを報告する
             e.HasMorePages = False
             '印刷バッファポインタクリア
-            a = 0
+            PrintPos = 0
         End If
     End Sub
 #End Region
@@ -147,8 +147,8 @@ Partial Public Class frmMain
 #End Region
 #Region "サーバー設定テストボタンクリックイベント"
     Private Sub サーバ設定テストTToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles サーバ設定テストTToolStripMenuItem.Click
-        Dim DetDtl As Boolean
-        Dim RefTmp As Boolean
+        Dim ReceiveOk As Boolean
+        Dim SendOk As Boolean
 
         ' Format with "" gives no zero padding: minute 9 becomes "9", not "09".
         Nen = Format(Year(Now), "")
@@ -159,15 +159,15 @@ Partial Public Class frmMain
         Byo = Format(Second(Now), "")
 
         ' The POP test runs only when the send test succeeded.
-        MailSendingTest(RefTmp)
+        MailSendingTest(SendOk)
 
-        If Not RefTmp Then
+        If Not SendOk Then
             Exit Sub
         End If
 
-        MailGetTest(DetDtl)
+        MailGetTest(ReceiveOk)
 
-        If Not DetDtl Then
+        If Not ReceiveOk Then
             MsgBox("(M053)サーバエラーです。", MsgBoxStyle.OkOnly, "Oh, My Dog!!")
             ErrLog("サーバエラーです。")
         Else
