@@ -383,16 +383,14 @@ Partial Public Class frmMain
         Dim wG As System.Drawing.Graphics = picAdjust.CreateGraphics()
 
         Dim p1 As System.Drawing.Pen
-        Dim p2 As System.Drawing.Pen
 
         p1 = New System.Drawing.Pen(System.Drawing.Color.Yellow)
-        p2 = New System.Drawing.Pen(System.Drawing.Color.White)
 
         ' The first 20 ticks are skipped. Tick 21 only seeds the graph start if AlarmStartStatus
         ' is still True; plotting begins after that.
         AlarmCounter += 1
         If AlarmCounter <= 20 Then
-            wG.Dispose() : p1.Dispose() : p2.Dispose()
+            wG.Dispose() : p1.Dispose()
             Exit Sub
         End If
 
@@ -427,7 +425,7 @@ Partial Public Class frmMain
         'ガイドラインより1cm以上上にグラフが来たらAlarm処理
         If AlarmScore > Rate * 5 Then Call AlarmProcess()
         NewGuideLine = AlarmScore
-        wG.Dispose() : p1.Dispose() : p2.Dispose()
+        wG.Dispose() : p1.Dispose()
     End Sub
 
     Private Sub tmIntvl_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmIntvl.Tick
@@ -474,13 +472,11 @@ Partial Public Class frmMain
         End If
 
         Call GetBitMap()
-        Dim imgBmp As New System.Drawing.Bitmap(picImg.Image)
         JpgName = MyPath & "\jpg\" & Nen & Tsuki.PadLeft(2, "0"c) & Nichi.PadLeft(2, "0"c) & _
             Ji.PadLeft(2, "0"c) & Hun.PadLeft(2, "0"c) & Byo.PadLeft(2, "0"c) & ".jpg"
         ' The jpg folder under MyPath must already exist; nothing here creates it.
         picImg.Image.Save(JpgName, System.Drawing.Imaging.ImageFormat.Jpeg)
         Call MailSendingAlarm()
-        imgBmp.Dispose()
 
     End Sub
 
@@ -580,7 +576,7 @@ Partial Public Class frmMain
         Dim wExe As String = My.Application.Info.DirectoryPath
         ' A null verb runs the default action for .html, opening the help file in the associated
         ' program. A return of 32 or less means it failed.
-        Dim ret As Integer = ShellExecute(Me.Handle.ToInt32(), vbNullString, _
+        ShellExecute(Me.Handle.ToInt32(), vbNullString, _
             wExe & "\BabyHelp\BabyHelp.html", vbNullString, "c:\", SW_SHOWNORMAL)
 
     End Sub
@@ -619,7 +615,6 @@ Partial Public Class frmMain
 
     Private Sub cmbTimer_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbTimer.TextChanged, cmbTimer.SelectedIndexChanged
 
-        Dim ret As Boolean
         With cmbTimer
             If .Text = "送信しない" Or .Text = "" Then
                 TimeValue = 0
@@ -629,7 +624,7 @@ Partial Public Class frmMain
                 TimeValue = Val(.Text) * 60 * 1000
             End If
             ' The raw text, not the milliseconds, is written to the registry on every change.
-            ret = SetReg("Software\MySweetBaby", "Timer", .Text)
+            SetReg("Software\MySweetBaby", "Timer", .Text)
         End With
 
 

@@ -178,13 +178,11 @@ Partial Public Class frmMain
     Private Sub tmTest_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmTest.Tick
         Dim gr As Graphics
         Dim pn As Pen
-        Dim pn2 As Pen
 
         ' Lines drawn through this Graphics are not kept by picAdjust and vanish on its next
         ' repaint.
         gr = picAdjust.CreateGraphics
         pn = New Pen(Color.Yellow)
-        pn2 = New Pen(Color.White)
 
 
         'タイマー起動回数をカウント
@@ -193,7 +191,7 @@ Partial Public Class frmMain
         '最初の5回はスキップ
         If TestCounter <= 5 Then
             ' The first five ticks take no frame and draw nothing.
-            gr.Dispose() : pn.Dispose() : pn2.Dispose()
+            gr.Dispose() : pn.Dispose()
             Exit Sub
         End If
 
@@ -238,7 +236,7 @@ Partial Public Class frmMain
         End If
 
         NewGuideLine = TestScore
-        gr.Dispose() : pn.Dispose() : pn2.Dispose()
+        gr.Dispose() : pn.Dispose()
 
     End Sub
 
@@ -570,11 +568,6 @@ CaptureError:
 
             'ガイド線を描画する
             'スレッショルドもテスト
-            Dim gr As Graphics
-            Dim pn2 As Pen
-            gr = picAdjust.CreateGraphics
-            pn2 = New Pen(Color.White)
-
             '赤色線の位置変更
             Dim Target As Integer
             Target = CInt(picAdjust.Top + ((picAdjust.Height / trSense.Maximum) * (trSense.Maximum - trSense.Value)))
@@ -584,8 +577,6 @@ CaptureError:
         End If
 
         'カメラスタート
-        Dim ret As Boolean
-        Dim dt As String
         CamStart(TargetCam, picCam)
         Application.DoEvents()
 
@@ -596,8 +587,7 @@ CaptureError:
             If LastDateTime < Now Then
 
                 LastDateTime = Now       '現在の日時をLastDateTimeへ格納
-                dt = LastDateTime.ToString("G")
-                ret = SetReg("Software\MySweetBaby", "LastDateTime", dt)
+                SetReg("Software\MySweetBaby", "LastDateTime", LastDateTime.ToString("G"))
 
             End If
 

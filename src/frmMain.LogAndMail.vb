@@ -30,11 +30,11 @@ Partial Public Class frmMain
                 PrintDocument1.PrintController = Controller
             Catch mex As Exception
                 MsgBox("(M050) プレビュー画面を表示しようとしたときにエラーが発生しました。 " & vbCrLf & _
-                       "プリンタが接続されているか確認してください。", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, Me.Text)
+                       "プリンタが接続されているか確認してください。", MsgBoxStyle.OkOnly, Me.Text)
             End Try
             FileClose(1)
         Catch ex As Exception
-            MsgBox("(M051) ログデータはありません。", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, Me.Text)
+            MsgBox("(M051) ログデータはありません。", MsgBoxStyle.OkOnly, Me.Text)
         End Try
     End Sub
     Private Sub ログ印刷PToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ログ印刷PToolStripMenuItem.Click
@@ -55,7 +55,7 @@ Partial Public Class frmMain
             FileClose(1)
         Catch ex As Exception
             FileClose(1)
-            MsgBox("(M052) ログデータはありません。", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, Me.Text)
+            MsgBox("(M052) ログデータはありません。", MsgBoxStyle.OkOnly, Me.Text)
         End Try
     End Sub
     '印刷時に発生するイベント
@@ -230,7 +230,6 @@ Partial Public Class frmMain
         Dim username As String = Acct
         Dim password As String = PWD
         Dim i As Integer
-        Dim erflg As String
 
         Rslt = False
 
@@ -250,7 +249,7 @@ Partial Public Class frmMain
                 For i = 0 To list.Count - 1
                     ' 受信処理
                     Try
-                        erflg = client.GetMail(list.Item(i))
+                        client.GetMail(list.Item(i))
                     Catch ex As Exception
                         Exit For
                     End Try
@@ -271,10 +270,6 @@ Partial Public Class frmMain
         ' The jpg below is saved from whatever picImg.Image holds after GetBitMap returns.
         GetBitMap()
 
-        '現在の画像をオブジェクト化する
-        Dim TimeBitMap As Bitmap
-        TimeBitMap = New Bitmap(picImg.Image)
-
         Nen = Format(Year(Now), "")
         Tsuki = Format(Month(Now), "")
         Nichi = Format(Day(Now), "")
@@ -287,7 +282,6 @@ Partial Public Class frmMain
         picImg.Image.Save(TimeJpgName, ImageFormat.Jpeg)
 
         MailSendingTimer()
-        TimeBitMap.Dispose()
 
     End Sub
     Private Sub MailSendingTimer()
@@ -402,12 +396,8 @@ Partial Public Class frmMain
         Dim MailNo As String
         Dim path As String
         Dim objTmpMail As Object
-        Dim lngPoint(5) As String
-        Dim tmp As Boolean
         Dim srctime As DateTime
         Dim ix As Integer
-        Dim ErrorDateString As String
-        Dim TmpBitMap As Bitmap
 
         Try
             'ファイル保存先の設定
@@ -464,21 +454,16 @@ Partial Public Class frmMain
 
                                     GetBitMap()
 
-                                    '現在の画像をオブジェクト化する
-                                    TmpBitMap = New Bitmap(picImg.Image)
-
                                     'タイマ送信データのファイルクリア/jpg作成
                                     ReqJpgName = MyPath & "\Req" & Nen & Tsuki & Nichi & Ji & Hun & Byo & ".jpg"
                                     picImg.Image.Save(ReqJpgName, ImageFormat.Jpeg)
 
                                     MailSendingRequest()
-                                    TmpBitMap.Dispose()
                                 End If
                                 ' The time is written to the registry after each accepted mail, so
                                 ' a restart skips requests already handled.
                                 LastDateTime = srctime
-                                ErrorDateString = LastDateTime.ToString("G")
-                                tmp = SetReg("Software\MySweetBaby", "LastDateTime", ErrorDateString)
+                                SetReg("Software\MySweetBaby", "LastDateTime", LastDateTime.ToString("G"))
                             End If
                         End If
                     End If

@@ -36,8 +36,6 @@ Partial Public Class frmMain
         AlarmStatus = False
     End Sub
     Private Sub InitialProcess()
-        Dim Dmy As String
-        Dim Tmp As Boolean
         Dim SubKey As String
         Dim KeyName As String
         Dim Kekka As String
@@ -48,12 +46,9 @@ Partial Public Class frmMain
         ' An empty result is treated as missing, and an empty value is written so the registry
         ' entry exists on the next start.
         If MailAddr = "" Then
-            ' The variable names are swapped here, but the arguments reach SetReg in the same
-            ' order as the other calls: key path first, value name second.
-            KeyName = "Software\MySweetBaby"
-            SubKey = "MailAddr"
-            Dmy = ""
-            Tmp = SetReg(KeyName, SubKey, Dmy)
+            SubKey = "Software\MySweetBaby"
+            KeyName = "MailAddr"
+            SetReg(SubKey, KeyName, "")
         End If
         txtAddr.Text = MailAddr
 
@@ -63,8 +58,7 @@ Partial Public Class frmMain
         If SMTP = "" Then
             SubKey = "Software\MySweetBaby"
             KeyName = "SMTP"
-            Dmy = ""
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, "")
         End If
         txtSMTP.Text = SMTP
 
@@ -74,8 +68,7 @@ Partial Public Class frmMain
         If POP3 = "" Then
             SubKey = "Software\MySweetBaby"
             KeyName = "POP3"
-            Dmy = ""
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, "")
         End If
         txtPOP3.Text = POP3
 
@@ -85,8 +78,7 @@ Partial Public Class frmMain
         If Acct = "" Then
             SubKey = "Software\MySweetBaby"
             KeyName = "Acct"
-            Dmy = ""
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, "")
         End If
         txtAcct.Text = Acct
 
@@ -96,8 +88,7 @@ Partial Public Class frmMain
         If PWD = "" Then
             SubKey = "Software\MySweetBaby"
             KeyName = "PWD"
-            Dmy = ""
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, "")
         End If
         txtPWD.Text = PWD
 
@@ -108,7 +99,7 @@ Partial Public Class frmMain
             ReceiveSubject = "Hello baby"
             SubKey = "Software\MySweetBaby"
             KeyName = "ReceiveSubject"
-            Tmp = SetReg(SubKey, KeyName, ReceiveSubject)
+            SetReg(SubKey, KeyName, ReceiveSubject)
         End If
         txtSubject.Text = ReceiveSubject
 
@@ -119,7 +110,7 @@ Partial Public Class frmMain
             ReceiveContents = "すぐ戻るからね。" & vbCrLf & "いい子にしててね。"
             SubKey = "Software\MySweetBaby"
             KeyName = "ReceiveContents"
-            Tmp = SetReg(SubKey, KeyName, ReceiveContents)
+            SetReg(SubKey, KeyName, ReceiveContents)
         End If
         txtContents.Text = ReceiveContents
 
@@ -129,15 +120,14 @@ Partial Public Class frmMain
         If SenderAddr = "" Then
             SubKey = "Software\MySweetBaby"
             KeyName = "SenderAddr"
-            Dmy = ""
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, "")
         End If
         txtSenderAddr.Text = SenderAddr
 
         SubKey = "Software\MySweetBaby"
         KeyName = "ReqRes"
         Kekka = GetReg(SubKey, KeyName)
-        ReqRes = 0
+        ReqRes = False
         ' Only "Y" turns replies on. An empty value is initialised to "N", and any other value
         ' leaves ReqRes off without being rewritten.
         If Kekka = "Y" Then
@@ -147,25 +137,23 @@ Partial Public Class frmMain
         If Kekka = "" Then
             SubKey = "Software\MySweetBaby"
             KeyName = "ReqRes"
-            Dmy = "N"
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, "N")
         End If
 
         SubKey = "Software\MySweetBaby"
         KeyName = "JpgDispose"
         Kekka = GetReg(SubKey, KeyName)
-        ' JpgDispose is 1 unless the stored value is exactly "N". An empty value is initialised to
+        ' JpgDispose is True unless the stored value is exactly "N". An empty value is initialised to
         ' "Y".
-        JpgDispose = 1
+        JpgDispose = True
         If Kekka = "N" Then
-            JpgDispose = 0
+            JpgDispose = False
             rdKeep.Checked = True
         End If
         If Kekka = "" Then
             SubKey = "Software\MySweetBaby"
             KeyName = "JpgDispose"
-            Dmy = "Y"
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, "Y")
         End If
 
         Rate = 4
@@ -253,36 +241,28 @@ Partial Public Class frmMain
             XY(2, 4) = 198
             SubKey = "Software\MySweetBaby"
             KeyName = "X1"
-            Dmy = Format(XY(1, 1), "")
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, Format(XY(1, 1), ""))
             SubKey = "Software\MySweetBaby"
             KeyName = "Y1"
-            Dmy = Format(XY(2, 1), "")
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, Format(XY(2, 1), ""))
             SubKey = "Software\MySweetBaby"
             KeyName = "X2"
-            Dmy = Format(XY(1, 2), "")
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, Format(XY(1, 2), ""))
             SubKey = "Software\MySweetBaby"
             KeyName = "Y2"
-            Dmy = Format(XY(2, 2), "")
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, Format(XY(2, 2), ""))
             SubKey = "Software\MySweetBaby"
             KeyName = "X3"
-            Dmy = Format(XY(1, 3), "")
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, Format(XY(1, 3), ""))
             SubKey = "Software\MySweetBaby"
             KeyName = "Y3"
-            Dmy = Format(XY(2, 3), "")
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, Format(XY(2, 3), ""))
             SubKey = "Software\MySweetBaby"
             KeyName = "X4"
-            Dmy = Format(XY(1, 4), "")
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, Format(XY(1, 4), ""))
             SubKey = "Software\MySweetBaby"
             KeyName = "Y4"
-            Dmy = Format(XY(2, 4), "")
-            Tmp = SetReg(SubKey, KeyName, Dmy)
+            SetReg(SubKey, KeyName, Format(XY(2, 4), ""))
         End If
         Call ReLine()
 
@@ -295,7 +275,7 @@ Partial Public Class frmMain
             Kekka = "送信しない"
             SubKey = "Software\MySweetBaby"
             KeyName = "Timer"
-            Tmp = SetReg(SubKey, KeyName, Kekka)
+            SetReg(SubKey, KeyName, Kekka)
             TimeValue = 0
         Else
             ' Converts minutes to timer milliseconds: "15" gives 15 * 60 * 1000 = 900000.
@@ -344,14 +324,11 @@ Partial Public Class frmMain
         ln41.Width = XY(1, 4) - XY(1, 1) + 1
     End Sub
     Private Sub SetRate(ByVal f As Integer)
-        Dim Rtn As String
         Dim SubKey As String
         Dim KeyName As String
         SubKey = "Software\MySweetBaby"
         KeyName = "Rate"
-        Rtn = Format(f, "")
-        Dim Tmp As Boolean
-        Tmp = SetReg(SubKey, KeyName, Rtn)
+        SetReg(SubKey, KeyName, Format(f, ""))
         Rate = f
     End Sub
     ''' <summary>
@@ -519,7 +496,7 @@ Partial Public Class frmMain
                 If iDev Then
                     ' The fixed 100-character buffers come back space-padded, so Trim is needed
                     ' before display.
-                    lstCam.Items.Add((Name.Trim()))
+                    lstCam.Items.Add(Name.Trim())
                 End If
                 Cnt = Cnt + 1
             Loop While iDev
@@ -553,8 +530,7 @@ Partial Public Class frmMain
         cmdHlt.Enabled = True
         cmdTest.Text = "テスト中"
         cmdTest.Enabled = False
-        ' TestStatus is Boolean, so 0 compares as False here.
-        If TestStatus = 0 Then
+        If Not TestStatus Then
             lstCam.Enabled = False
             cmdWatch.Enabled = False
             cmdEnd.Enabled = False
@@ -567,17 +543,12 @@ Partial Public Class frmMain
             picAdjust.Image = Nothing
             ' Lets the cleared picAdjust repaint before the border line is moved.
             Windows.Forms.Application.DoEvents()
-            Dim G As Graphics
-            G = picAdjust.CreateGraphics()
-            Dim P As Pen
-            P = New Pen(Color.White)
             Dim X As Integer
             ' Places the border line at the height matching the sensitivity, measured down from
             ' the top of picAdjust. With Top 10, Height 100, Maximum 10 and Value 4, X = 10 + 10 *
             ' 6 = 70. Higher values move the line up.
-            X = CDbl(picAdjust.Top) + (CDbl(picAdjust.Height) / CDbl(trSense.Maximum)) * (CDbl(trSense.Maximum) - CDbl((trSense.Value)))
+            X = picAdjust.Top + (picAdjust.Height / trSense.Maximum) * (trSense.Maximum - trSense.Value)
             lnBorder.Top = X
-            G.Dispose() : P.Dispose()
             Windows.Forms.Application.DoEvents()
         End If
         Call CamStart(TargetCam, picCam)
