@@ -1,8 +1,3 @@
-Imports System.Runtime.InteropServices
-Imports System.Drawing.Imaging
-Imports System.Media
-Imports System.Security.Permissions
-
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

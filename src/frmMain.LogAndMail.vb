@@ -3,7 +3,6 @@ Option Explicit On
 
 Imports System.IO
 Imports System.Net.Mail
-Imports System.Math
 Imports System.Drawing.Imaging
 
 Partial Public Class frmMain

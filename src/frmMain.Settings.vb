@@ -1,7 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports System.Security.Cryptography
-Imports System.Drawing.Imaging
 Partial Public Class frmMain
 	
 	Inherits System.Windows.Forms.Form

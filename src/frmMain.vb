@@ -1,6 +1,3 @@
-Imports System.Runtime.InteropServices
-Imports System.Drawing.Printing
-
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
