@@ -24,8 +24,11 @@ Partial Public Class frmMain
             Try
                 PrintPreviewDialog1.Document = PrintDocument1
                 Dim Controller As System.Drawing.Printing.PrintController = PrintDocument1.PrintController
+                ' Mono's preview puts its own controller on the document only when the document has
+                ' none with a status dialog, as a print leaves it, and leaves it there afterwards:
+                ' the preview starts from none, and the printer's is given back.
+                PrintDocument1.PrintController = Nothing
                 PrintPreviewDialog1.ShowDialog()
-                ' Mono's preview leaves its own controller on the document: give the printer's back.
                 PrintDocument1.PrintController = Controller
             Catch mex As Exception
                 MsgBox("(M050) プレビュー画面を表示しようとしたときにエラーが発生しました。 " & vbCrLf & _

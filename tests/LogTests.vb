@@ -40,26 +40,42 @@ Public Class LogTests
     End Function
 
     <Fact>
-    Public Sub PreviewLaysTheLogOutLeavesPrintingToThePrinterAndWithNoLogSaysM051()
+    Public Sub PreviewLaysTheLogOutAlsoAfterAPrintLeavesPrintingToThePrinterAndWithNoLogSaysM051()
         Dim f = OpenMain(Color.White)
         f.ログプレビューVToolStripMenuItem.PerformClick()
         Assert.True(Dialogs.Said("M051"))
 
         f.ErrLog("first line")
         f.ErrLog("second line")
-        Dim page As Bitmap = Nothing
-        Dialogs.Handle = Sub(d)
-                             Dim control = DirectCast(d, PrintPreviewDialog).PrintPreviewControl
-                             Dim pages As Reflection.FieldInfo = GetType(PrintPreviewControl).GetField("page_infos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                             WaitFor(Function() pages.GetValue(control) IsNot Nothing)
-                             page = New Bitmap(DirectCast(pages.GetValue(control), Printing.PreviewPageInfo())(0).Image)
-                             d.Close()
-                         End Sub
-        f.ログプレビューVToolStripMenuItem.PerformClick()
+        PreviewShowsTheLog(f)
         Assert.Contains("first line""" & vbCrLf, PrintData)
+        Assert.Contains("second line", PagesOf(PrintLog(f))(0))
+        ' After a print the preview still shows the log, and sends nothing to the printer.
+        Dim printed = Directory.GetFiles(PdfDir).Length
+        PreviewShowsTheLog(f)
+        Threading.Thread.Sleep(3000)
+        Assert.Equal(printed, Directory.GetFiles(PdfDir).Length)
+    End Sub
+
+    ''' <summary>Opens ログプレビュー, takes its first page once it is laid out, and closes it.</summary>
+    Private Sub PreviewShowsTheLog(f As frmMain)
+        Dim page As Bitmap = Nothing
+        Dim pages As Reflection.FieldInfo = GetType(PrintPreviewControl).GetField("page_infos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dialogs.Handle = Sub(d)
+                         End Sub
+        Using watch As New Timer With {.Interval = 50, .Enabled = True}
+            AddHandler watch.Tick, Sub()
+                                       Dim d = Application.OpenForms.OfType(Of PrintPreviewDialog)().FirstOrDefault()
+                                       Dim infos = If(d Is Nothing, Nothing, DirectCast(pages.GetValue(d.PrintPreviewControl), Printing.PreviewPageInfo()))
+                                       If infos Is Nothing Then Return
+                                       If infos.Length > 0 Then page = New Bitmap(infos(0).Image)
+                                       d.Close()
+                                   End Sub
+            f.ログプレビューVToolStripMenuItem.PerformClick()
+        End Using
+        Assert.NotNull(page)
         Dim inked = Enumerable.Range(0, page.Height).Count(Function(y) Enumerable.Range(0, page.Width \ 4).Any(Function(x) page.GetPixel(x * 4, y).GetBrightness() < 0.5))
         Assert.InRange(inked, 10, page.Height \ 4)
-        Assert.Contains("second line", PagesOf(PrintLog(f))(0))
     End Sub
 
     <Fact>
