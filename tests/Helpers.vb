@@ -89,20 +89,27 @@ Public Class Dialogs
 
     Public ReadOnly Seen As New List(Of String)
     Public Handle As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Cancel
-    Private ReadOnly Answered As New HashSet(Of Form)
+    ''' <summary>When each open dialog was answered: one still open 2 s later is answered again.</summary>
+    Private ReadOnly Answered As New Dictionary(Of Form, DateTime)
     Private WithEvents Poll As New Timer With {.Interval = 50, .Enabled = True}
 
     Private Sub Poll_Tick(sender As Object, e As EventArgs) Handles Poll.Tick
-        Answered.RemoveWhere(Function(x) Not x.Visible)
-        For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible AndAlso Not Answered.Contains(x)).ToList()
-            Answered.Add(f)
+        For Each f In Answered.Keys.Where(Function(x) Not x.Visible).ToList()
+            Answered.Remove(f)
+        Next
+        For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible AndAlso Not (Answered.ContainsKey(x) AndAlso Answered(x) > DateTime.Now.AddSeconds(-2))).ToList()
+            Answered(f) = DateTime.Now
             Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)
             If text IsNot Nothing Then
                 Seen.Add(text)
                 f.DialogResult = If(text.Contains("(M060)"), DialogResult.Yes, DialogResult.No)
             Else
                 Seen.Add(f.Text)
-                Handle(f)
+                Try
+                    Handle(f)
+                Catch ex As NullReferenceException
+                    ' A dialog whose controls are not there yet is answered again later.
+                End Try
             End If
         Next
     End Sub
