@@ -62,17 +62,13 @@ Public Class LogTests
         Dim page As Bitmap = Nothing
         Dim pages As Reflection.FieldInfo = GetType(PrintPreviewControl).GetField("page_infos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Dialogs.Handle = Sub(d)
+                             Dim infos = DirectCast(pages.GetValue(DirectCast(d, PrintPreviewDialog).PrintPreviewControl), Printing.PreviewPageInfo())
+                             ' Not laid out yet: Dialogs hands the preview over again 2 s later.
+                             If infos Is Nothing Then Return
+                             If infos.Length > 0 Then page = New Bitmap(infos(0).Image)
+                             d.Close()
                          End Sub
-        Using watch As New Timer With {.Interval = 50, .Enabled = True}
-            AddHandler watch.Tick, Sub()
-                                       Dim d = Application.OpenForms.OfType(Of PrintPreviewDialog)().FirstOrDefault()
-                                       Dim infos = If(d Is Nothing, Nothing, DirectCast(pages.GetValue(d.PrintPreviewControl), Printing.PreviewPageInfo()))
-                                       If infos Is Nothing Then Return
-                                       If infos.Length > 0 Then page = New Bitmap(infos(0).Image)
-                                       d.Close()
-                                   End Sub
-            f.ログプレビューVToolStripMenuItem.PerformClick()
-        End Using
+        f.ログプレビューVToolStripMenuItem.PerformClick()
         Assert.NotNull(page)
         Dim inked = Enumerable.Range(0, page.Height).Count(Function(y) Enumerable.Range(0, page.Width \ 4).Any(Function(x) page.GetPixel(x * 4, y).GetBrightness() < 0.5))
         Assert.InRange(inked, 10, page.Height \ 4)
