@@ -46,10 +46,13 @@ Public Class StartTests
         Dim f = OpenMain(Color.White, Color.Black)
         TestScore = 0
         f.tmTest.Interval = 20
+        ' TestScore is above 0 for one tick only: a handler after the form's own notes it then.
+        Dim scored = False
+        AddHandler f.tmTest.Tick, Sub() scored = scored OrElse TestScore > 0
         f.cmdTest.PerformClick()
         Assert.Equal("テスト中", f.cmdTest.Text)
         Assert.False(f.cmdWatch.Enabled)
-        Assert.True(WaitFor(Function() TestScore > 0))
+        Assert.True(WaitFor(Function() scored))
 
         f.cmdSus.PerformClick()
         Assert.Equal("テスト再開", f.cmdTest.Text)
